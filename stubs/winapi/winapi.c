@@ -186,6 +186,18 @@ static Window parent_of(Display *d, Window w, Window *root)
     return parent;
 }
 
+/* Has the window and all inside it painted again. */
+static void redraw_all(Display *d, Window w)
+{
+    Window root, parent, *children = NULL;
+    unsigned int count, i;
+    XClearArea(d, w, 0, 0, 0, 0, True);
+    if (XQueryTree(d, w, &root, &parent, &children, &count) && children) {
+        for (i = 0; i < count; i++) redraw_all(d, children[i]);
+        XFree(children);
+    }
+}
+
 /* The window takes the region as its shape (a copy). A form's inner window sits in an outer,
    top-level window, which takes the shape too, so the desktop shows around it. */
 int SetWindowRgn(int hwnd, int hrgn, int redraw)
@@ -194,13 +206,13 @@ int SetWindowRgn(int hwnd, int hrgn, int redraw)
     Rgn *rgn = region(hrgn);
     Window w = (Window)(unsigned int)hwnd, root, outer, outer_root, child;
     int x, y;
-    (void)redraw;
     if (!d || !rgn) return 0;
     XShapeCombineRectangles(d, w, ShapeBounding, 0, 0, rgn->rects, rgn->count, ShapeSet, Unsorted);
     outer = parent_of(d, w, &root);
     if (outer && outer != root && parent_of(d, outer, &outer_root) == outer_root &&
         XTranslateCoordinates(d, w, outer, 0, 0, &x, &y, &child))
         XShapeCombineRectangles(d, outer, ShapeBounding, x, y, rgn->rects, rgn->count, ShapeSet, Unsorted);
+    if (redraw) redraw_all(d, w);
     XFlush(d);
     return 1;
 }
