@@ -68,8 +68,7 @@ Public Class Theme
 
     ''' <summary>
     ''' Width and height are read once, so this must be called again after the window changes size.
-    ''' The region goes to this control's own handle, while the size comes from the form that is
-    ''' passed in.
+    ''' The region, built from the size of the form that is passed in, goes to that form.
     ''' </summary>
     Public Sub SethWndRgn(ByRef hWnd As System.Windows.Forms.Form)
 
@@ -189,7 +188,7 @@ Public Class Theme
         Call CombineRgn(hrgn1, hrgn1, hrgn2, 2)
         DeleteObject(hrgn2)
 
-        hWnd_ = Me.Handle
+        hWnd_ = hWnd.Handle
         SetWindowRgn(hWnd_.ToInt32, hrgn1, True)
 
         ' Starts hover polling once the shape is set.
@@ -247,7 +246,7 @@ Public Class Theme
         Me.PictureBox0.Image = Me.PictureBox42.Image
     End Sub
 
-    Private Sub PictureBox1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub PictureBox1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseDown
         If m_MaxButton = True Then
             Me.TimerTheme.Enabled = False
             Me.PictureBox1.Image = Me.PictureBox52.Image
