@@ -189,11 +189,11 @@ Public Class Theme
         DeleteObject(hrgn2)
 
         hWnd_ = hWnd.Handle
-        SetWindowRgn(hWnd_.ToInt32, hrgn1, True)
+        ' Once the window has taken the region, the system owns it; it is deleted only when not taken.
+        If SetWindowRgn(hWnd_.ToInt32, hrgn1, True) = 0 Then DeleteObject(hrgn1)
 
         ' Starts hover polling once the shape is set.
         Me.TimerTheme.Enabled = True
-        DeleteObject(hrgn1)
 
     End Sub
 

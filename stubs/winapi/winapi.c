@@ -198,8 +198,9 @@ static void redraw_all(Display *d, Window w)
     }
 }
 
-/* The window takes the region as its shape (a copy). A form's inner window sits in an outer,
-   top-level window, which takes the shape too, so the desktop shows around it. */
+/* The window takes the region as its shape; the region is then the system's, and is released here
+   once copied. A form's inner window sits in an outer, top-level window, which takes the shape too,
+   so the desktop shows around it. */
 int SetWindowRgn(int hwnd, int hrgn, int redraw)
 {
     Display *d = display();
@@ -212,6 +213,7 @@ int SetWindowRgn(int hwnd, int hrgn, int redraw)
     if (outer && outer != root && parent_of(d, outer, &outer_root) == outer_root &&
         XTranslateCoordinates(d, w, outer, 0, 0, &x, &y, &child))
         XShapeCombineRectangles(d, outer, ShapeBounding, x, y, rgn->rects, rgn->count, ShapeSet, Unsorted);
+    DeleteObject(hrgn);
     if (redraw) redraw_all(d, w);
     XFlush(d);
     return 1;
