@@ -70,16 +70,15 @@ Public Class Theme
     ''' Width and height are read once, so this must be called again after the window changes size.
     ''' The region, built from the size of the form that is passed in, goes to that form.
     ''' </summary>
-    Public Sub SethWndRgn(ByRef hWnd As System.Windows.Forms.Form)
+    Public Sub SethWndRgn(ByRef setFrm As System.Windows.Forms.Form)
 
         Dim hrgn1, hrgn2 As Integer
         Dim y As Integer
         Dim length, hight As Integer
-        Dim hWnd_ As IntPtr
 
         'ウィンドウ幅と高さの取得
-        length = hWnd.Width
-        hight = hWnd.Height
+        length = setFrm.Width
+        hight = setFrm.Height
 
         ' The window shape is built as a union of one-pixel-high rows with insets that round the
         ' corners. CreateRectRgn excludes the right and bottom edges. Rows 0 and 1 cover only a
@@ -188,9 +187,8 @@ Public Class Theme
         Call CombineRgn(hrgn1, hrgn1, hrgn2, 2)
         DeleteObject(hrgn2)
 
-        hWnd_ = hWnd.Handle
         ' Once the window has taken the region, the system owns it; it is deleted only when not taken.
-        If SetWindowRgn(hWnd_.ToInt32, hrgn1, True) = 0 Then DeleteObject(hrgn1)
+        If SetWindowRgn(setFrm.Handle.ToInt32, hrgn1, True) = 0 Then DeleteObject(hrgn1)
 
         ' Starts hover polling once the shape is set.
         Me.TimerTheme.Enabled = True
