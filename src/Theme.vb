@@ -351,7 +351,7 @@ Public Class Theme
         (ByVal hWnd As Integer, _
         ByVal hWndInsertAfter As Integer, _
         ByVal x As Integer, _
-        ByRef y As Object, _
+        ByVal y As Integer, _
         ByVal cx As Integer, _
         ByVal cy As Integer, _
         ByVal wFlags As Integer) As Integer
